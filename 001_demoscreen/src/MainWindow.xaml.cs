@@ -1,6 +1,7 @@
 using System;
 using System.Windows;
 using System.Windows.Input;
+using System.Windows.Media;
 
 namespace demo_screen
 {
@@ -48,10 +49,11 @@ namespace demo_screen
 
         private void SizeChange()
         {
-            int MyWidth = checked((int)Math.Round(this.Width, 0));
-            int MyHeight = checked((int)Math.Round(this.Height, 0));
+            DpiScale dpi = VisualTreeHelper.GetDpi(this);
+            int MyWidth = checked((int)Math.Round(this.ActualWidth * dpi.DpiScaleX, 0));
+            int MyHeight = checked((int)Math.Round(this.ActualHeight * dpi.DpiScaleY, 0));
             WindowSize.Content = "Width " + MyWidth + " x " + MyHeight + " Height Pixel";
-            MegaPixel.Content = checked(MyWidth * MyHeight) + " MP";
+            MegaPixel.Content = Math.Round(checked(MyWidth * MyHeight) / 1000000.0, 2) + " MP";
         }
     }
 }
