@@ -20,11 +20,11 @@ namespace screen_counter
             InitializeComponent();
 
         }
-        private void MainWindow_Initialized(object sender, EventArgs e)
+        private async void MainWindow_Initialized(object sender, EventArgs e)
         {
             WindowState = WindowState.Minimized;
             make_screens();
-            System.Threading.Thread.Sleep(4000);
+            await System.Threading.Tasks.Task.Delay(4000);
             Application.Current.Shutdown();
         }
         public async void make_screens()
@@ -73,10 +73,11 @@ namespace screen_counter
                 window.Content = gridx;
                 window.Background = new SolidColorBrush((Color.FromArgb(0, 255, 255, 255)));
                 window.AllowsTransparency = true;
-                window.Left = screen.Bounds.Left;
-                window.Top = screen.Bounds.Top;
-                window.Width = screen.Bounds.Width;
-                window.Height = screen.Bounds.Height;
+                DpiScale dpi = VisualTreeHelper.GetDpi(this);
+                window.Left = screen.Bounds.Left / dpi.DpiScaleX;
+                window.Top = screen.Bounds.Top / dpi.DpiScaleY;
+                window.Width = screen.Bounds.Width / dpi.DpiScaleX;
+                window.Height = screen.Bounds.Height / dpi.DpiScaleY;
                 window.Show();
             }
 
