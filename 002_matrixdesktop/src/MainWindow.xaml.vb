@@ -383,8 +383,10 @@ Partial Public Class MainWindow
     Public Function GetAllProcessWindows() As List(Of Tuple(Of String, String, Integer, Integer, Integer))
         Dim processWindows As New List(Of Tuple(Of String, String, Integer, Integer, Integer))
         ' The list travels to the callback through lParam as a GCHandle, since EnumWindows only
-        ' passes a pointer.
-        EnumWindows(AddressOf EnumWindowsCallback, GCHandle.ToIntPtr(GCHandle.Alloc(processWindows)))
+        ' passes a pointer; the handle is freed once the enumeration is done.
+        Dim handle As GCHandle = GCHandle.Alloc(processWindows)
+        EnumWindows(AddressOf EnumWindowsCallback, GCHandle.ToIntPtr(handle))
+        handle.Free()
         Return processWindows
     End Function
 
