@@ -31,6 +31,7 @@ namespace screen_counter
         {
             InitializeComponent();
             int i = 0;
+            DpiScale dpi = VisualTreeHelper.GetDpi(this);
             foreach (Screen screen in Screen.AllScreens)
 
             {
@@ -73,7 +74,6 @@ namespace screen_counter
                 window.Content = gridx;
                 window.Background = new SolidColorBrush((Color.FromArgb(0, 255, 255, 255)));
                 window.AllowsTransparency = true;
-                DpiScale dpi = VisualTreeHelper.GetDpi(this);
                 window.Left = screen.Bounds.Left / dpi.DpiScaleX;
                 window.Top = screen.Bounds.Top / dpi.DpiScaleY;
                 window.Width = screen.Bounds.Width / dpi.DpiScaleX;
