@@ -37,17 +37,15 @@ namespace caption_viewer
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                var obj = new SelectionChangedEventHandler(this.myList_SelectionChanged);
-                var myList = this._myList;
-                if (myList is object)
+                var selectionChanged = new SelectionChangedEventHandler(this.myList_SelectionChanged);
+                if (this._myList != null)
                 {
-                    myList.SelectionChanged -= obj;
+                    this._myList.SelectionChanged -= selectionChanged;
                 }
                 this._myList = value;
-                myList = this._myList;
-                if (myList is object)
+                if (this._myList != null)
                 {
-                    myList.SelectionChanged += obj;
+                    this._myList.SelectionChanged += selectionChanged;
                 }
             }
         }
@@ -74,23 +72,21 @@ namespace caption_viewer
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                var obj = new RoutedEventHandler(this.CMD_REFRESH_Click);
-                var obj1 = new MouseEventHandler(this.CMD_REFRESH_MouseMove);
-                var obj2 = new MouseEventHandler(this.CMD_REFRESH_MouseLeave);
-                var cmdREFRESH = this._CMD_REFRESH;
-                if (cmdREFRESH is object)
+                var click = new RoutedEventHandler(this.CMD_REFRESH_Click);
+                var mouseMove = new MouseEventHandler(this.CMD_REFRESH_MouseMove);
+                var mouseLeave = new MouseEventHandler(this.CMD_REFRESH_MouseLeave);
+                if (this._CMD_REFRESH != null)
                 {
-                    cmdREFRESH.Click -= obj;
-                    cmdREFRESH.MouseMove -= obj1;
-                    cmdREFRESH.MouseLeave -= obj2;
+                    this._CMD_REFRESH.Click -= click;
+                    this._CMD_REFRESH.MouseMove -= mouseMove;
+                    this._CMD_REFRESH.MouseLeave -= mouseLeave;
                 }
                 this._CMD_REFRESH = value;
-                cmdREFRESH = this._CMD_REFRESH;
-                if (cmdREFRESH is object)
+                if (this._CMD_REFRESH != null)
                 {
-                    cmdREFRESH.Click += obj;
-                    cmdREFRESH.MouseMove += obj1;
-                    cmdREFRESH.MouseLeave += obj2;
+                    this._CMD_REFRESH.Click += click;
+                    this._CMD_REFRESH.MouseMove += mouseMove;
+                    this._CMD_REFRESH.MouseLeave += mouseLeave;
                 }
             }
         }
