@@ -71,7 +71,7 @@ public partial class MainWindow
         {
             return;
         }
-        Clipboard.SetText(Strings.Replace(myList.SelectedItem.ToString(), "⎚ ", "", 1, -1, CompareMethod.Binary));
+        Clipboard.SetText(Strings.Replace(myList.SelectedItem.ToString(), "⎚ ", ""));
     }
 
     #region Windows Subroutines

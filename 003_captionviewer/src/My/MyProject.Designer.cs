@@ -29,11 +29,11 @@ namespace caption_viewer.My
                 [DebuggerHidden]
                 get
                 {
-                    if (ThreadSafeObjectProvider<T>.m_ThreadStaticValue == null)
+                    if (m_ThreadStaticValue == null)
                     {
-                        ThreadSafeObjectProvider<T>.m_ThreadStaticValue = Activator.CreateInstance<T>();
+                        m_ThreadStaticValue = new T();
                     }
-                    return ThreadSafeObjectProvider<T>.m_ThreadStaticValue;
+                    return m_ThreadStaticValue;
                 }
             }
 
