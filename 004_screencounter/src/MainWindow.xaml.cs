@@ -1,8 +1,6 @@
 using System;
-using System.Net.NetworkInformation;
 using System.Windows;
 using System.Windows.Controls;
-using System.Windows.Documents;
 using System.Windows.Media;
 using System.Windows.Forms;
 using Label = System.Windows.Controls.Label;
@@ -44,8 +42,8 @@ namespace screen_counter
                     Topmost = true,
                     ResizeMode = ResizeMode.NoResize
                 };
-                Grid gridx = new Grid();
-                gridx.Background = new SolidColorBrush((Color.FromArgb(180, 255, 255, 255)));
+                Grid grid = new Grid();
+                grid.Background = new SolidColorBrush(Color.FromArgb(180, 255, 255, 255));
                 Label screenLabel = new Label
                 {
                     Content = i,
@@ -69,10 +67,10 @@ namespace screen_counter
                     Opacity = 1.0                                // 100% opacity (0.0 = invisible, 1.0 = fully visible)
 
                 };
-                gridx.Children.Add(screenLabel);
-                gridx.Children.Add(copyright);
-                window.Content = gridx;
-                window.Background = new SolidColorBrush((Color.FromArgb(0, 255, 255, 255)));
+                grid.Children.Add(screenLabel);
+                grid.Children.Add(copyright);
+                window.Content = grid;
+                window.Background = new SolidColorBrush(Color.FromArgb(0, 255, 255, 255));
                 window.AllowsTransparency = true;
                 window.Left = screen.Bounds.Left / dpi.DpiScaleX;
                 window.Top = screen.Bounds.Top / dpi.DpiScaleY;
