@@ -405,15 +405,15 @@ Partial Public Class MainWindow
             If Not String.IsNullOrEmpty(windowTitle) AndAlso IsDesktopWindowVisible(hwnd) Then
                 Dim process As System.Diagnostics.Process = Nothing
                 Try
-                    Dim M_HWND As Integer = hwnd
-                    Dim M_INT As Integer = GET_WINDOW_SIZE(hwnd)
+                    Dim windowHandle As Integer = hwnd
+                    Dim windowArea As Integer = GET_WINDOW_SIZE(hwnd)
                     ' GetProcessById raises ArgumentException when the process has already exited.
                     ' Such a window is left out of the list.
                     process = System.Diagnostics.Process.GetProcessById(processId)
-                    Console.WriteLine(process.ProcessName, M_INT)
+                    Console.WriteLine(process.ProcessName, windowArea)
                     ' Item4 carries the handle as an Integer and Item5 the outer area used for the
                     ' splash threshold.
-                    Dim processWindow As Tuple(Of String, String, Integer, Integer, Integer) = Tuple.Create(Of String, String, Integer, Integer, Integer)(process.ProcessName, windowTitle, process.Id, M_HWND, M_INT)
+                    Dim processWindow As Tuple(Of String, String, Integer, Integer, Integer) = Tuple.Create(Of String, String, Integer, Integer, Integer)(process.ProcessName, windowTitle, process.Id, windowHandle, windowArea)
                     processWindows.Add(processWindow)
                 Catch ex As ArgumentException
                 End Try
@@ -423,10 +423,10 @@ Partial Public Class MainWindow
     End Function
 
     Public Function GET_WINDOW_SIZE(hwnd As IntPtr) As Integer
-        Dim windowRect2 As RECTEX
-        GetWindowRect(hwnd, windowRect2)
-        Dim width As Integer = windowRect2.Right - windowRect2.Left
-        Dim height As Integer = windowRect2.Bottom - windowRect2.Top
+        Dim windowRect As RECTEX
+        GetWindowRect(hwnd, windowRect)
+        Dim width As Integer = windowRect.Right - windowRect.Left
+        Dim height As Integer = windowRect.Bottom - windowRect.Top
         ' For example, 800 by 600 gives 480000.
         GET_WINDOW_SIZE = width * height
     End Function
